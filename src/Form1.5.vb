@@ -32,4 +32,12 @@ Partial Public Class Form1
     Friend WithEvents TextBox17 As TextBox
     Friend WithEvents TextBox18 As TextBox
     Friend WithEvents TextBox19 As TextBox
+    Friend WithEvents TextBox8 As TextBox
+    Friend WithEvents TextBox9 As TextBox
+    Friend WithEvents TextBox16 As TextBox
+    Friend WithEvents ComboBox1 As ComboBox
+    Friend WithEvents TabControl1 As TabControl
+    Friend WithEvents TabPage1 As TabPage
+    Friend WithEvents Label21 As Label
+    Friend WithEvents StatusStrip1 As StatusStrip
 End Class

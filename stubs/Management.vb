@@ -20,11 +20,11 @@ Namespace System.Management
         End Sub
 
         Public Function [Get]() As ManagementObjectCollection
-            Dim path As String = Environment.GetEnvironmentVariable("WMI_DATA")
-            If String.IsNullOrEmpty(path) Then path = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "wmi.txt")
+            Dim dataPath As String = Environment.GetEnvironmentVariable("WMI_DATA")
+            If String.IsNullOrEmpty(dataPath) Then dataPath = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "wmi.txt")
             Dim found As New List(Of ManagementObject)
             Dim current As ManagementObject = Nothing
-            For Each line As String In File.ReadAllLines(path)
+            For Each line As String In File.ReadAllLines(dataPath)
                 If line.StartsWith("[") AndAlso line.EndsWith("]") Then
                     current = Nothing
                     If line.Substring(1, line.Length - 2) = query Then
