@@ -71,6 +71,8 @@ Partial Public Class Form1
                 swWriter.Flush()
                 nsStream.Close()
                 swWriter.Close()
+                ' Dispose may run twice (Application.Exit); the link is gone after the first.
+                tcpConnect = False
             End If
         End If
         If disposing Then

@@ -72,7 +72,7 @@ Friend Class ServerSide
     End Function
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        If Not Form.IsDisposed Then Form.Dispose()
+        Form.Dispose()
         connection.Close()
         listener.Stop()
     End Sub
