@@ -131,19 +131,24 @@ Partial Public Class Form1
     End Sub
 
     Private Function AesEncryptor(text As String, key As String, iv As String) As String
-        Dim keyBytes As Byte() = System.Text.Encoding.UTF8.GetBytes(key)
-        Dim ivBytes As Byte() = System.Text.Encoding.UTF8.GetBytes(iv)
-        ReDim Preserve keyBytes(31)
-        ReDim Preserve ivBytes(15)
-        Using cipher As Aes = Aes.Create()
-            cipher.Mode = CipherMode.CBC
-            cipher.Padding = PaddingMode.PKCS7
-            Dim plain As Byte() = System.Text.Encoding.UTF8.GetBytes(text)
-            Return Convert.ToBase64String(cipher.CreateEncryptor(keyBytes, ivBytes).TransformFinalBlock(plain, 0, plain.Length))
+        Dim plain As Byte() = System.Text.Encoding.UTF8.GetBytes(text)
+        Using transform As ICryptoTransform = AesTransform(key, iv, True)
+            Return Convert.ToBase64String(transform.TransformFinalBlock(plain, 0, plain.Length))
         End Using
     End Function
 
     Private Function AesDecryptor(text As String, key As String, iv As String) As String
+        Dim encrypted As Byte() = Convert.FromBase64String(text)
+        Using transform As ICryptoTransform = AesTransform(key, iv, False)
+            Return System.Text.Encoding.UTF8.GetString(transform.TransformFinalBlock(encrypted, 0, encrypted.Length))
+        End Using
+    End Function
+
+    ''' <summary>
+    ''' AES-CBC with PKCS7 padding; the key's UTF-8 bytes are padded with zeros or cut to 32 bytes,
+    ''' the IV's to 16.
+    ''' </summary>
+    Private Function AesTransform(key As String, iv As String, encrypt As Boolean) As ICryptoTransform
         Dim keyBytes As Byte() = System.Text.Encoding.UTF8.GetBytes(key)
         Dim ivBytes As Byte() = System.Text.Encoding.UTF8.GetBytes(iv)
         ReDim Preserve keyBytes(31)
@@ -151,8 +156,7 @@ Partial Public Class Form1
         Using cipher As Aes = Aes.Create()
             cipher.Mode = CipherMode.CBC
             cipher.Padding = PaddingMode.PKCS7
-            Dim encrypted As Byte() = Convert.FromBase64String(text)
-            Return System.Text.Encoding.UTF8.GetString(cipher.CreateDecryptor(keyBytes, ivBytes).TransformFinalBlock(encrypted, 0, encrypted.Length))
+            Return If(encrypt, cipher.CreateEncryptor(keyBytes, ivBytes), cipher.CreateDecryptor(keyBytes, ivBytes))
         End Using
     End Function
 

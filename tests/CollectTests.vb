@@ -36,6 +36,20 @@ Public Class CollectTests
     End Sub
 
     <Fact>
+    Public Sub ClickWithDepEStopsOnEmptyTextBox9BeforeCollecting()
+        Dim form As Form1 = StartForm(DataFile("wmi.txt"))
+        ' nonform keeps the message box from blocking the test.
+        GetType(Form1).GetField("nonform", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(form, True)
+        GetType(Form1).GetField("DepE", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(form, True)
+        form.TextBox8.Text = "PC-042"
+        form.TextBox9.Text = ""
+        CType(form.Controls.Find("Button1", True)(0), Button).PerformClick()
+        Assert.True(form.Label21.Visible)
+        Assert.Equal("", form.TextBox3.Text)
+        form.Dispose()
+    End Sub
+
+    <Fact>
     Public Sub GetmacChoosesWiredAdapterAndFallsBackToVirtual()
         Dim form As Form1 = StartForm(DataFile("wmi.txt"))
         Dim parts As String() = CStr(CallPrivate(form, "getmac")).Split("|"c)
