@@ -11,6 +11,7 @@ Module Module1
             Dim rs As Microsoft.Win32.RegistryKey = rk.OpenSubKey(strKey)
             If rs Is Nothing Then Return False
             strValue = rs.GetValue(strName)
+            rs.Close()
             ' True even when the value is absent, leaving strValue Nothing.
             Return True
         Catch ex As Exception
@@ -79,6 +80,7 @@ Module Module1
                 SoftwareList &= displayName & CStr(BoxInt(514))
             End If
         Next
+        uninstallKey.Close()
     End Sub
 
     ''' <summary>
