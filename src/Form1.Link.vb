@@ -11,7 +11,6 @@ Imports System.Management.Automation.Runspaces
 Partial Public Class Form1
     Inherits System.Windows.Forms.Form
 
-    '在parts中没有的private变量:
     Private srRead As StreamReader
     Private Smessage As String
     Private nsStream As NetworkStream
