@@ -16,7 +16,7 @@ Partial Public Class Form1
     Private nsStream As NetworkStream
     Private tcpClient As TcpClient
     Private tcpConnect As Boolean
-    Private VersionMatched As Boolean
+    Private SubnetMatched As Boolean
     Private nonform As Boolean
     Private success
     Dim configpath As String
@@ -33,21 +33,21 @@ Partial Public Class Form1
                     For Each ip As String In ComboBox1.Items
                         If ip.Split("."c)(0) = TextBox13.Text.Split("."c)(0) AndAlso ip.Split("."c)(1) = TextBox13.Text.Split("."c)(1) AndAlso ip.Split("."c)(2) = TextBox13.Text.Split("."c)(2) Then
                             ComboBox1.Text = ip
-                            VersionMatched = True
+                            SubnetMatched = True
                             Exit For
                         ElseIf ip.Split("."c)(0) = TextBox13.Text.Split("."c)(0) AndAlso ip.Split("."c)(1) = TextBox13.Text.Split("."c)(1) Then
-                            If VersionMatched = False Then
+                            If SubnetMatched = False Then
                                 ComboBox1.Text = ip
                             End If
-                        ElseIf VersionMatched = False AndAlso ip <> "" Then
+                        ElseIf SubnetMatched = False AndAlso ip <> "" Then
                             ComboBox1.Text = ip
                         End If
                     Next
                 End If
                 '发送版本号
                 Dim client As TcpClient = New TcpClient(New IPEndPoint(IPAddress.Parse(ComboBox1.Text), 0))
-                Dim myendpoint As IPEndPoint = New IPEndPoint(IPAddress.Parse(TextBox13.Text), CInt(TextBox16.Text))
-                client.Connect(myendpoint)
+                Dim serverEndPoint As IPEndPoint = New IPEndPoint(IPAddress.Parse(TextBox13.Text), CInt(TextBox16.Text))
+                client.Connect(serverEndPoint)
                 nsStream = client.GetStream()
                 swWriter = New StreamWriter(nsStream)
                 swWriter.WriteLine(AesEncryptor("Version:" & Format(FileDateTime(configpath), "<string 5458>"), "<AES_KEY>", "<AES_IV>"))

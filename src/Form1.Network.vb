@@ -11,7 +11,7 @@ Partial Public Class Form1
         Dim result As String
         Dim searcher As New ManagementObjectSearcher("select * from win32_NetworkAdapterConfiguration")
         Dim moCollection As ManagementObjectCollection = searcher.Get()
-        Dim mac As String = "", Name1 As String = "", 描述 As String = "", Ip地址 As String = "", fallbackMac As String = ""
+        Dim mac As String = "", adapterName As String = "", 描述 As String = "", Ip地址 As String = "", fallbackMac As String = ""
         For Each mo As ManagementObject In moCollection
             If CBool(mo("IPEnabled")) AndAlso mo("ServiceName").Contains("vwifimp") = False Then
                 ' netid persists across calls. Once it is set, later adapters and later calls
@@ -38,15 +38,15 @@ Partial Public Class Form1
             ' This check comes after the IP is collected, so adapters without a MAC still add to
             ' allIP.
             If mac = "" Then Continue For
-            Name1 = CStr(mo("Description"))
-            If Name1.Contains("Wireless") OrElse Name1.Contains("WiFi") Then
-                Name1 = "无线网卡(" & Name1 & ")"
-            ElseIf (CBool(mo("IPEnabled")) AndAlso Name1.Contains("Virtual")) OrElse Name1.Contains("VMware") OrElse Name1.Contains("WAN") OrElse Name1.Contains("VirtualBox") OrElse Name1.Contains("微软虚拟") OrElse Name1.Contains("Hyper-V") Then
-                Name1 = "虚拟网卡(" & Name1 & ")"
-            ElseIf Name1.Contains("Microsoft ISATAP Adapter") OrElse Name1.Contains("Microsoft Teredo Tunneling Adapter") Then
+            adapterName = CStr(mo("Description"))
+            If adapterName.Contains("Wireless") OrElse adapterName.Contains("WiFi") Then
+                adapterName = "无线网卡(" & adapterName & ")"
+            ElseIf (CBool(mo("IPEnabled")) AndAlso adapterName.Contains("Virtual")) OrElse adapterName.Contains("VMware") OrElse adapterName.Contains("WAN") OrElse adapterName.Contains("VirtualBox") OrElse adapterName.Contains("微软虚拟") OrElse adapterName.Contains("Hyper-V") Then
+                adapterName = "虚拟网卡(" & adapterName & ")"
+            ElseIf adapterName.Contains("Microsoft ISATAP Adapter") OrElse adapterName.Contains("Microsoft Teredo Tunneling Adapter") Then
                 Continue For
             End If
-            描述 = 描述 & Name1 & "," & mac & "," & Ip地址 & "#"
+            描述 = 描述 & adapterName & "," & mac & "," & Ip地址 & "#"
         Next
         If netid = "" Then
             netid = fallbackMac
