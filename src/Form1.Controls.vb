@@ -1,8 +1,6 @@
 Imports Microsoft.Win32
 Imports System.Security.Cryptography
 Imports System.Management
-Imports System.EventArgs
-Imports System.Object
 Partial Public Class Form1
     Inherits System.Windows.Forms.Form
 

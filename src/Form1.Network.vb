@@ -59,25 +59,23 @@ Partial Public Class Form1
     End Function
 
     Private Sub time1_Elapsed(source As Object, e As System.Timers.ElapsedEventArgs)
-        Dim sender As Object
         Console.WriteLine("计时器触发:" & Now)
         ' Registration is sent only while a writer to the server exists.
         If swWriter IsNot Nothing Then
             Console.WriteLine("超过5秒未收到指令,尝试发送注册信息")
-            Button1_Click(sender, e)
+            Button1_Click(Nothing, e)
         Else
             Console.WriteLine("尚未连接到服务器")
         End If
     End Sub
 
     Private Sub time2_Elapsed(source As Object, e As System.Timers.ElapsedEventArgs)
-        Dim sender As Object
         _retryCount = 1
         ' Stopping first makes this run once per start.
         time2.Stop()
         If TextBox8.Text = "" Then
             TextBox8.Text = Environment.MachineName
         End If
-        Button1_Click(sender, e)
+        Button1_Click(Nothing, e)
     End Sub
 End Class

@@ -6,7 +6,6 @@ Partial Public Class Form1
     Inherits System.Windows.Forms.Form
 
     Private Sub Button1_Click(sender As System.Object, e As System.EventArgs)
-        Dim defaultValue As Object
         Dim monitorText As Object
         Dim videoText As Object
         Dim currentUserKey As RegistryKey
@@ -67,7 +66,7 @@ Partial Public Class Form1
                 Next
             End If
         Next
-        If Me.TextBox8.Text = "" AndAlso nonform = defaultValue Then
+        If Me.TextBox8.Text = "" AndAlso Not nonform Then
             MessageBox.Show(CStr(BoxInt(634)), CStr(BoxInt(654)))
             Exit Sub
         End If
@@ -76,7 +75,7 @@ Partial Public Class Form1
         If DepE Then
             Me.Label21.Visible = True
             If Me.TextBox9.Text = "" Then
-                If nonform = defaultValue Then
+                If Not nonform Then
                     MessageBox.Show(CStr(BoxInt(668)), CStr(BoxInt(654)))
                 End If
                 Exit Sub
@@ -189,7 +188,7 @@ Partial Public Class Form1
         diskSearcher = New ManagementObjectSearcher(CStr(BoxInt(1640)))
         diskText = ""
         diskDisplay = ""
-        diskSize = CStr(0)
+        diskSize = "0"
         diskSerial = ""
         diskModel = ""
         diskTotal = 0
@@ -380,13 +379,13 @@ Partial Public Class Form1
                             If idParts(1).Length < 4 Then
                                 Exit For
                             End If
-                            If Strings.Right(idParts(1), 4) = CStr(GetMonitorProductCode(monitors(m))) Then
-                                If CStr(GetMonitorFriendlyName(monitors(m))) = "" Then
-                                    monitorName = CStr(GetMonitorInstanceName(monitors(m))).Split("\"c)(1)
+                            If Strings.Right(idParts(1), 4) = GetMonitorProductCode(monitors(m)) Then
+                                If GetMonitorFriendlyName(monitors(m)) = "" Then
+                                    monitorName = GetMonitorInstanceName(monitors(m)).Split("\"c)(1)
                                 Else
-                                    monitorName = CStr(GetMonitorFriendlyName(monitors(m)))
+                                    monitorName = GetMonitorFriendlyName(monitors(m))
                                 End If
-                                monitorSerialNo = CStr(GetMonitorSerialNumber(monitors(m)))
+                                monitorSerialNo = GetMonitorSerialNumber(monitors(m))
                                 monitors.RemoveAt(m)
                                 Exit For
                             End If
@@ -417,12 +416,12 @@ Partial Public Class Form1
             monitorSerial = ""
             monitors = GetDesktopMonitorsID()
             For n As Integer = 0 To monitors.Count - 1
-                If CStr(GetMonitorFriendlyName(monitors(n))) = "" Then
-                    monitorInfo = CStr(GetMonitorInstanceName(monitors(n))).Split("\"c)(1)
+                If GetMonitorFriendlyName(monitors(n)) = "" Then
+                    monitorInfo = GetMonitorInstanceName(monitors(n)).Split("\"c)(1)
                 Else
-                    monitorInfo = CStr(GetMonitorFriendlyName(monitors(n)))
+                    monitorInfo = GetMonitorFriendlyName(monitors(n))
                 End If
-                monitorSerial = CStr(GetMonitorSerialNumber(monitors(n)))
+                monitorSerial = GetMonitorSerialNumber(monitors(n))
                 reportText = reportText & CStr(BoxInt(2722)) & CStr(n + 1) & CStr(BoxInt(1628)) & monitorInfo & CStr(BoxInt(1572)) & monitorSerial & CStr(BoxInt(1634))
                 ' monitorText is an Object, so & converts the boxed values and the Integer to
                 ' strings.
