@@ -79,14 +79,14 @@ Partial Public Class Form1
                 If Not (receive <> "" AndAlso AesDecryptor(receive, "<AES_KEY>", "<AES_IV>") = "<string 5570>") Then
                     Smessage = receive
                 End If
-                Dim oldmessage As String = Smessage
+                Dim encryptedMessage As String = Smessage
                 If Smessage <> "" Then
                     Smessage = AesDecryptor(Smessage, "<AES_KEY>", "<AES_IV>")
                 End If
                 If Smessage <> "" AndAlso Smessage.Contains("<string 5584>") Then
-                    Smessage = oldmessage
+                    Smessage = encryptedMessage
                     Textwrite(False)
-                    TxtWriter(configpath, oldmessage)
+                    TxtWriter(configpath, encryptedMessage)
                 End If
             Catch ex As Exception
                 Thread.Sleep(1000)
